@@ -281,6 +281,45 @@ Friend Class OrderRow
     End Sub
 End Class
 
+<System.Runtime.Serialization.CollectionDataContractAttribute(Name:="OrderRowCollection", [Namespace]:="http://service.webshop.example")>  _
+Friend Class OrderRowCollection
+    Inherits System.Collections.Generic.List(Of OrderRow)
+End Class
+
+<System.Runtime.Serialization.DataContractAttribute(Name:="BullCategory", [Namespace]:="http://service.webshop.example")>  _
+Friend Class BullCategory
+    <System.Runtime.Serialization.DataMemberAttribute()>  _
+    Friend Property Id() As Integer
+    
+    <System.Runtime.Serialization.DataMemberAttribute()>  _
+    Friend Property Description() As String
+End Class
+
+<System.Runtime.Serialization.CollectionDataContractAttribute(Name:="BullCategoryCollection", [Namespace]:="http://service.webshop.example")>  _
+Friend Class BullCategoryCollection
+    Inherits System.Collections.Generic.List(Of BullCategory)
+End Class
+
+<System.Runtime.Serialization.DataContractAttribute(Name:="BullItem", [Namespace]:="http://service.webshop.example")>  _
+Friend Class BullItem
+    <System.Runtime.Serialization.DataMemberAttribute()>  _
+    Friend Property ArticleNumber() As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute()>  _
+    Friend Property BullCode() As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute()>  _
+    Friend Property BullCentral() As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute()>  _
+    Friend Property Description() As String
+End Class
+
+<System.Runtime.Serialization.CollectionDataContractAttribute(Name:="BullItemCollection", [Namespace]:="http://service.webshop.example")>  _
+Friend Class BullItemCollection
+    Inherits System.Collections.Generic.List(Of BullItem)
+End Class
+
 ''' <summary>
 ''' ConfigurationName must equal the contract attribute of the client endpoint in the application
 ''' config.
